@@ -40,6 +40,10 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
     Private Shared Function SelectObject(ByVal hwnd As IntPtr, ByVal obj As IntPtr) As Integer
     End Function
 
+    Private Const AC_SRC_OVER As Byte = 0
+    Private Const AC_SRC_ALPHA As Byte = 1
+    Private Const ULW_ALPHA As Integer = 2
+
     Public Structure BLENDFUNCTION
         Public BlendOp As Byte
         Public BlendFlags As Byte

@@ -15,7 +15,7 @@ Public Class StartTests
         End Using
         Assert.True(Pump(Function() f.lstMsg.Items.Count = 1))
         Assert.Equal("127.0.0.1 任务 1", f.lstMsg.Items(0))
-        Click(f.UBClose)
+        Raise(f.UBClose, "OnClick")
         Assert.True(Pump(Function() f.IsDisposed))
         Assert.True(closing)
     End Sub

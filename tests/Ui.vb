@@ -3,9 +3,9 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Module Ui
-    ''' <summary>Pumps the message loop until the condition holds or five seconds pass.</summary>
-    Function Pump(condition As Func(Of Boolean)) As Boolean
-        Dim until As Date = Date.Now.AddSeconds(5)
+    ''' <summary>Pumps the message loop until the condition holds or the seconds pass.</summary>
+    Function Pump(condition As Func(Of Boolean), Optional seconds As Double = 5) As Boolean
+        Dim until As Date = Date.Now.AddSeconds(seconds)
         Do
             Application.DoEvents()
             If condition() Then Return True
@@ -14,7 +14,18 @@ Module Ui
         Return False
     End Function
 
-    Sub Click(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    ''' <summary>Calls a control's protected On... method, as its window does on user input.</summary>
+    Sub Raise(c As Control, method As String, Optional e As EventArgs = Nothing)
+        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {If(e, EventArgs.Empty)})
     End Sub
+
+    Function At(x As Integer, y As Integer) As MouseEventArgs
+        Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+    End Function
+
+    Function Shown(f As Form) As Form
+        f.Show()
+        Pump(Function() f.Visible)
+        Return f
+    End Function
 End Module

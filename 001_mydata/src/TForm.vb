@@ -1,5 +1,5 @@
 Public Class TForm
-    Dim Mpoint As Point
+    Dim Mpoint As New Point(-2, -2)
     Private m_captioncolor As Color
     Private m_borderwidth As Integer
     Private m_borderColor As Color
@@ -131,7 +131,7 @@ Public Class TForm
     Private Sub Form1_MouseMove(sender As Object, e As MouseEventArgs) Handles MyBase.MouseMove
         ' Edge resizing works only in the Normal state, and only while MaximizeBox is True.
         If WindowState <> FormWindowState.Normal Or MaximizeBox = False Then Exit Sub
-        ' -2 in Mpoint.X means no press is active; MouseUp sets it. Until then a move only picks
+        ' -2 in Mpoint.X means no press is active; it starts so and MouseUp sets it. Until then a move only picks
         ' the resize cursor.
         If Mpoint.X = -2 Then
             Dim csp As Cursor
@@ -331,6 +331,14 @@ Public Class TForm
         ' Runs once at load. The box sits 5 px from the right and is centred in the caption; the
         ' Top|Right anchor keeps it there afterwards.
         Ctrbox.Location = New Point(Me.Width - Ctrbox.Width - 5, CInt((Padding.Top - Ctrbox.Height) / 2))
+        UB = {UbLock, UBIco, UBMin, UBMax, UBClose}
+        ICM = {{ICM0, ICM1, ICM2, ICM3}, {ICMs0, ICMs1, ICMs2, ICMs3}}
+        For Each b As OButton In UB
+            GetImg(b.ImageNormal, b.Tag, 0, 0) : GetImg(b.ImageHover, b.Tag, 1, 0)
+            GetImg(b.ImageDown, b.Tag, 2, 0) : GetImg(b.ImageEnabled, b.Tag, 3, 0)
+            GetImg(b.SImage, b.Tag, 0, 1) : GetImg(b.SImageHover, b.Tag, 1, 1)
+            GetImg(b.SImageDown, b.Tag, 2, 1) : GetImg(b.SImageEnabled, b.Tag, 3, 1)
+        Next
     End Sub
 
     ''' <summary>

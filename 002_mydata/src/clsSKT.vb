@@ -84,9 +84,9 @@ Public Class clsSKT
     End Sub
 
     Public Sub Dispose()
+        receivingThread.Abort()
         ReceivSoket.Close()
         SendSocket.Close()
-        receivingThread.Abort()
     End Sub
 
 '' ====================================================

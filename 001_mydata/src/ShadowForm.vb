@@ -161,8 +161,8 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
     '创造点滴防止程序关闭失败
     Private Sub zcontrol_HandleDestroyed(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZControl.HandleDestroyed
         ' Closes together with the target so this window is not left open after the target's
-        ' handle is gone.
-        Close()
+        ' handle is gone. Dispose, since Mono ignores Close on a disabled form such as this one.
+        Dispose()
     End Sub
 
 

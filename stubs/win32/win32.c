@@ -4,6 +4,7 @@
  * WM_DELETE_WINDOW message. Capture, regions and layered windows only report success, and
  * gdi32's regions and memory DCs are plain handles. Built and registered by build.sh. */
 #include <X11/Xlib.h>
+#include <dlfcn.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -204,7 +205,21 @@ extern int GdipDisposeImage(void *image);
 
 static Display *dpy;
 
+/* The program's own X connection, which Mono keeps in System.Drawing.GDIPlus.Display: drawing
+ * through it comes after Mono's own painting of the window, as on Windows. */
 static Display *display(void) {
+    void *(*image_loaded)(const char *) = dlsym(RTLD_DEFAULT, "mono_image_loaded");
+    void *(*class_from_name)(void *, const char *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_from_name");
+    void *(*field_from_name)(void *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_get_field_from_name");
+    void *(*class_vtable)(void *, void *) = dlsym(RTLD_DEFAULT, "mono_class_vtable");
+    void *(*domain_get)(void) = dlsym(RTLD_DEFAULT, "mono_domain_get");
+    void (*static_get)(void *, void *, void *) = dlsym(RTLD_DEFAULT, "mono_field_static_get_value");
+    void *image, *klass, *field;
+    if (dpy) return dpy;
+    image = image_loaded ? image_loaded("System.Drawing") : NULL;
+    klass = image ? class_from_name(image, "System.Drawing", "GDIPlus") : NULL;
+    field = klass ? field_from_name(klass, "Display") : NULL;
+    if (field) static_get(class_vtable(domain_get(), klass), field, &dpy);
     if (!dpy) dpy = XOpenDisplay(NULL);
     return dpy;
 }

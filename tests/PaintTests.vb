@@ -1,23 +1,26 @@
 Public Class PaintTests
+    Shared Function ScreenPixel(c As Control, x As Integer, y As Integer) As Integer
+        Using b As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(b)
+            g.CopyFromScreen(c.PointToScreen(New Point(x, y)), Point.Empty, New Size(1, 1))
+            Return b.GetPixel(0, 0).ToArgb()
+        End Using
+    End Function
+
     <Fact>
-    Public Sub ShownMyTextAndChoosBokPaintThroughTheWindowDC()
-        Using f As New Form()
-            Dim t As New MyText() With {.Parent = f}
-            Dim c As New ChoosBok() With {.Parent = f, .Top = 40}
-            f.Show()
-            Pump(Function() f.Visible)
+    Public Sub ShownMyTextDrawsItsBorderThroughTheWindowDC()
+        Using f As Form = Shown(New Form())
+            Dim t As New MyText() With {.Parent = f, .Width = 120}
+            Pump(Function() t.Visible)
             t.BorderColor = Color.Red
-            c.BorderColor = Color.Blue
-            t.Refresh()
-            c.Refresh()
-            Application.DoEvents()
+            Assert.True(Pump(Function() ScreenPixel(t, 60, 0) = Color.Red.ToArgb()))
+            t.BorderColor = Color.Blue
+            Assert.True(Pump(Function() ScreenPixel(t, 60, 0) = Color.Blue.ToArgb()))
         End Using
     End Sub
 
     <Fact>
     Public Sub SetAutoRgnRunsForEachStyle()
-        Using f As New Form()
-            f.Show()
+        Using f As Form = Shown(New Form())
             For Each style As Integer In {-1, 0, 1}
                 SetAutoRgn(f.Handle, f.Size, style)
             Next

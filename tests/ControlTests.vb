@@ -141,8 +141,7 @@ Public Class ControlTests
                 Function()
                     c.Refresh()
                     Application.DoEvents()
-                    Using b As New Bitmap(c.Width, c.Height), g As Graphics = Graphics.FromImage(b)
-                        g.CopyFromScreen(c.PointToScreen(Point.Empty), Point.Empty, c.Size)
+                    Using b As Bitmap = Grab(c)
                         Assert.Equal(Color.Red.ToArgb(), b.GetPixel(0, c.Height \ 2).ToArgb())
                         Return Enumerable.Range(1, c.Width - 2).First(Function(x) Enumerable.Range(2, c.Height - 4).Any(Function(y) b.GetPixel(x, y).R < 128))
                     End Using

@@ -1,8 +1,7 @@
 Public Class PaintTests
     Shared Function ScreenPixel(c As Control, x As Integer, y As Integer) As Integer
-        Using b As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(b)
-            g.CopyFromScreen(c.PointToScreen(New Point(x, y)), Point.Empty, New Size(1, 1))
-            Return b.GetPixel(0, 0).ToArgb()
+        Using b As Bitmap = Grab(c)
+            Return b.GetPixel(x, y).ToArgb()
         End Using
     End Function
 

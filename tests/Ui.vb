@@ -23,6 +23,15 @@ Module Ui
         Return New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
     End Function
 
+    ''' <summary>What the screen shows of the control: drawing done on its window directly, too.</summary>
+    Function Grab(c As Control) As Bitmap
+        Dim b As New Bitmap(c.Width, c.Height)
+        Using g As Graphics = Graphics.FromImage(b)
+            g.CopyFromScreen(c.PointToScreen(Point.Empty), Point.Empty, c.Size)
+        End Using
+        Return b
+    End Function
+
     Function Shown(f As Form) As Form
         f.Show()
         Pump(Function() f.Visible)

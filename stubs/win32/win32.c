@@ -208,14 +208,17 @@ static Display *dpy;
 /* The program's own X connection, which Mono keeps in System.Drawing.GDIPlus.Display: drawing
  * through it comes after Mono's own painting of the window, as on Windows. */
 static Display *display(void) {
-    void *(*image_loaded)(const char *) = dlsym(RTLD_DEFAULT, "mono_image_loaded");
-    void *(*class_from_name)(void *, const char *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_from_name");
-    void *(*field_from_name)(void *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_get_field_from_name");
-    void *(*class_vtable)(void *, void *) = dlsym(RTLD_DEFAULT, "mono_class_vtable");
-    void *(*domain_get)(void) = dlsym(RTLD_DEFAULT, "mono_domain_get");
-    void (*static_get)(void *, void *, void *) = dlsym(RTLD_DEFAULT, "mono_field_static_get_value");
+    void *(*image_loaded)(const char *), *(*class_from_name)(void *, const char *, const char *);
+    void *(*field_from_name)(void *, const char *), *(*class_vtable)(void *, void *), *(*domain_get)(void);
+    void (*static_get)(void *, void *, void *);
     void *image, *klass, *field;
     if (dpy) return dpy;
+    image_loaded = dlsym(RTLD_DEFAULT, "mono_image_loaded");
+    class_from_name = dlsym(RTLD_DEFAULT, "mono_class_from_name");
+    field_from_name = dlsym(RTLD_DEFAULT, "mono_class_get_field_from_name");
+    class_vtable = dlsym(RTLD_DEFAULT, "mono_class_vtable");
+    domain_get = dlsym(RTLD_DEFAULT, "mono_domain_get");
+    static_get = dlsym(RTLD_DEFAULT, "mono_field_static_get_value");
     image = image_loaded ? image_loaded("System.Drawing") : NULL;
     klass = image ? class_from_name(image, "System.Drawing", "GDIPlus") : NULL;
     field = klass ? field_from_name(klass, "Display") : NULL;

@@ -1,8 +1,9 @@
 /* Stand-in for the Windows DLLs kernel32, user32 and gdi32, for mydata under Mono on Linux.
  * Only the members the program calls. kernel32's INI functions work on real files; user32's
  * window DCs are libgdiplus graphics on the window's X drawable; WM_CLOSE becomes the X
- * WM_DELETE_WINDOW message. Capture, regions and layered windows only report success, and
- * gdi32's regions and memory DCs are plain handles. Built and registered by build.sh. */
+ * WM_DELETE_WINDOW message; ReleaseCapture ungrabs the pointer and WM_SYSCOMMAND SC_MOVE asks the
+ * window manager to move the window (EWMH _NET_WM_MOVERESIZE). Regions and layered windows only
+ * report success, and gdi32's regions and memory DCs are plain handles. Built and registered by build.sh. */
 #include <X11/Xlib.h>
 #include <dlfcn.h>
 #include <stdint.h>
@@ -246,9 +247,21 @@ int ReleaseDC(void *hwnd, void *hdc) {
     return 1;
 }
 
+/* The window the window manager manages: a form's handle is Mono's inner window, its parent. */
+static Window frame(Display *d, Window w) {
+    Window root, parent = 0, *kids = NULL;
+    unsigned int n;
+    if (!XQueryTree(d, w, &root, &parent, &kids, &n)) return w;
+    if (kids) XFree(kids);
+    return parent && parent != root ? parent : w;
+}
+
 int SendMessageA(unsigned int hwnd, unsigned int msg, int wparam, void *lparam) {
     Display *d = display();
     XEvent ev;
+    Window root, child;
+    int x, y, wx, wy;
+    unsigned int mask;
     if (!d) return 0;
     if (msg == 0x10) {           /* WM_CLOSE: ask the window to close, as the window manager does */
         memset(&ev, 0, sizeof ev);
@@ -263,11 +276,35 @@ int SendMessageA(unsigned int hwnd, unsigned int msg, int wparam, void *lparam) 
     } else if (msg == 307) {     /* WM_CTLCOLOREDIT: expose the window so it paints again */
         XClearArea(d, hwnd, 0, 0, 0, 0, True);
         XFlush(d);
+    } else if (msg == 0x112 && (wparam & 0xFFF0) == 0xF010) {  /* WM_SYSCOMMAND SC_MOVE */
+        /* The window manager's move from the pointer, as EWMH _NET_WM_MOVERESIZE asks it, only
+         * while the button is down: as on Windows, a press already released moves nothing. */
+        XQueryPointer(d, DefaultRootWindow(d), &root, &child, &x, &y, &wx, &wy, &mask);
+        if (!(mask & Button1Mask)) return 0;
+        memset(&ev, 0, sizeof ev);
+        ev.xclient.type = ClientMessage;
+        ev.xclient.window = frame(d, hwnd);
+        ev.xclient.message_type = XInternAtom(d, "_NET_WM_MOVERESIZE", False);
+        ev.xclient.format = 32;
+        ev.xclient.data.l[0] = x;
+        ev.xclient.data.l[1] = y;
+        ev.xclient.data.l[2] = 8;  /* move */
+        ev.xclient.data.l[3] = 1;  /* button 1 */
+        ev.xclient.data.l[4] = 1;  /* from an application */
+        XSendEvent(d, DefaultRootWindow(d), False, SubstructureRedirectMask | SubstructureNotifyMask, &ev);
+        XFlush(d);
     }
     return 0;
 }
 
-int ReleaseCapture(void) { return 1; }
+/* Releases Mono's pointer grab, so that the window manager can take the pointer. */
+int ReleaseCapture(void) {
+    Display *d = display();
+    if (!d) return 0;
+    XUngrabPointer(d, CurrentTime);
+    XFlush(d);
+    return 1;
+}
 
 int SetCursorPos(int x, int y) {
     Display *d = display();

@@ -18,11 +18,12 @@ Public Class PaintTests
     End Sub
 
     <Fact>
-    Public Sub SetAutoRgnRunsForEachStyle()
-        Using f As Form = Shown(New Form())
-            For Each style As Integer In {-1, 0, 1}
-                SetAutoRgn(f.Handle, f.Size, style)
-            Next
+    Public Sub SetAutoRgnRoundsTheWindowsCorners()
+        Using f As Form = Shown(New Form() With {.FormBorderStyle = FormBorderStyle.None, .BackColor = Color.Red, .Size = New Size(200, 150)})
+            Assert.True(Pump(Function() ScreenPixel(f, 0, 0) = Color.Red.ToArgb()))
+            SetAutoRgn(f.Handle, f.Size, 0)
+            Assert.True(Pump(Function() ScreenPixel(f, 0, 0) <> Color.Red.ToArgb()))
+            Assert.Equal(Color.Red.ToArgb(), ScreenPixel(f, 100, 0))
         End Using
     End Sub
 End Class

@@ -2,7 +2,7 @@
 # Builds the Windows-DLL stand-in (win32.c) and registers it for Mono in ~/.mono/config.
 set -e
 cd "$(dirname "$0")"
-gcc -shared -fPIC -O2 -Wall -o libwin32.so win32.c -lX11 -ldl -L/usr/lib -lgdiplus
+gcc -shared -fPIC -O2 -Wall -o libwin32.so win32.c -lX11 -lXext -ldl -L/usr/lib -lgdiplus
 lib="$(pwd)/libwin32.so"
 mkdir -p "$HOME/.mono"
 {

@@ -2,9 +2,11 @@
  * Only the members the program calls. kernel32's INI functions work on real files; user32's
  * window DCs are libgdiplus graphics on the window's X drawable; WM_CLOSE becomes the X
  * WM_DELETE_WINDOW message; ReleaseCapture ungrabs the pointer and WM_SYSCOMMAND SC_MOVE asks the
- * window manager to move the window (EWMH _NET_WM_MOVERESIZE). Regions and layered windows only
- * report success, and gdi32's regions and memory DCs are plain handles. Built and registered by build.sh. */
+ * window manager to move the window (EWMH _NET_WM_MOVERESIZE); SetWindowRgn shapes the window
+ * by a round-rect region (X Shape extension). Layered windows only report success, and gdi32's
+ * memory DCs are plain handles. Built and registered by build.sh. */
 #include <X11/Xlib.h>
+#include <X11/extensions/shape.h>
 #include <dlfcn.h>
 #include <stdint.h>
 #include <stdio.h>
@@ -314,8 +316,6 @@ int SetCursorPos(int x, int y) {
     return 1;
 }
 
-int SetWindowRgn(unsigned int hwnd, unsigned int rgn, int redraw) { return 1; }
-
 int UpdateLayeredWindow(void *hwnd, void *sdc, void *loc, void *size, void *srcdc, void *sloc,
                         int key, void *blend, int flags) { return 1; }
 
@@ -326,6 +326,7 @@ int UpdateLayeredWindow(void *hwnd, void *sdc, void *loc, void *size, void *srcd
 enum { FREE, REGION, MEMORY_DC };
 static int kind[HANDLES];
 static uintptr_t selected[HANDLES];
+static int round_rect[HANDLES][6];  /* a region's x1, y1, x2, y2 and corner ellipse */
 
 static unsigned int new_handle(int k) {
     int i;
@@ -339,7 +340,47 @@ static int slot(uintptr_t h, int k) {
     return i < HANDLES && kind[i] == k ? (int)i : -1;
 }
 
-unsigned int CreateRoundRectRgn(int x1, int y1, int x2, int y2, int w, int h) { return new_handle(REGION); }
+unsigned int CreateRoundRectRgn(int x1, int y1, int x2, int y2, int w, int h) {
+    unsigned int rgn = new_handle(REGION);
+    int *r;
+    if (!rgn) return 0;
+    r = round_rect[rgn - FIRST_HANDLE];
+    r[0] = x1; r[1] = y1; r[2] = x2; r[3] = y2;
+    r[4] = w < x2 - x1 ? w : x2 - x1;
+    r[5] = h < y2 - y1 ? h : y2 - y1;
+    return rgn;
+}
+
+/* user32's SetWindowRgn: the window takes the round rectangle's shape through the X Shape
+ * extension, on Mono's top-level window around the form's own. */
+int SetWindowRgn(unsigned int hwnd, unsigned int rgn, int redraw) {
+    Display *d = display();
+    int i = slot(rgn, REGION), *r, x, y;
+    unsigned int width, height, border, depth;
+    Window top, root;
+    Pixmap mask;
+    GC gc;
+    if (!d || i < 0) return 0;
+    r = round_rect[i];
+    top = frame(d, hwnd);
+    XGetGeometry(d, top, &root, &x, &y, &width, &height, &border, &depth);
+    mask = XCreatePixmap(d, top, width, height, 1);
+    gc = XCreateGC(d, mask, 0, NULL);
+    XSetForeground(d, gc, 0);
+    XFillRectangle(d, mask, gc, 0, 0, width, height);
+    XSetForeground(d, gc, 1);
+    XFillRectangle(d, mask, gc, r[0] + r[4] / 2, r[1], r[2] - r[0] - r[4], r[3] - r[1]);
+    XFillRectangle(d, mask, gc, r[0], r[1] + r[5] / 2, r[2] - r[0], r[3] - r[1] - r[5]);
+    XFillArc(d, mask, gc, r[0], r[1], r[4], r[5], 0, 360 * 64);
+    XFillArc(d, mask, gc, r[2] - r[4], r[1], r[4], r[5], 0, 360 * 64);
+    XFillArc(d, mask, gc, r[0], r[3] - r[5], r[4], r[5], 0, 360 * 64);
+    XFillArc(d, mask, gc, r[2] - r[4], r[3] - r[5], r[4], r[5], 0, 360 * 64);
+    XShapeCombineMask(d, top, ShapeBounding, 0, 0, mask, ShapeSet);
+    XFreeGC(d, gc);
+    XFreePixmap(d, mask);
+    XFlush(d);
+    return 1;
+}
 
 void *CreateCompatibleDC(void *hdc) { return (void *)(uintptr_t)new_handle(MEMORY_DC); }
 

@@ -129,6 +129,12 @@ Public Class TFormTests
             Assert.Equal(New Rectangle(before.X - 20, before.Y, before.Width + 20, before.Height), f.Bounds)
             Raise(f, "OnMouseUp", At(-18, 100))
             Assert.Equal(Cursors.Default, f.Cursor)
+            before = f.Bounds
+            Raise(f, "OnMouseMove", At(f.Width - 2, 100))
+            Raise(f, "OnMouseDown", At(f.Width - 2, 100))
+            Raise(f, "OnMouseMove", At(f.Width + 18, 100))
+            Pump(Function() Not f.TformTime.Enabled)
+            Assert.Equal(New Rectangle(before.X, before.Y, before.Width + 20, before.Height), f.Bounds)
         End Using
     End Sub
 

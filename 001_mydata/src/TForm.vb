@@ -165,7 +165,7 @@ Public Class TForm
                     Mpoint.X = e.X
                     Me.Width = Me.Width + a
 
-                    Rc.X = Me.Left : Rc.Y = Me.Top : Rc.Width = Me.Width + a : Rc.Height = Me.Height
+                    Rc.X = Me.Left : Rc.Y = Me.Top : Rc.Width = Me.Width : Rc.Height = Me.Height
                 End If
                 TformTime.Enabled = True
             ElseIf Cursor = Cursors.SizeNS Then

@@ -58,6 +58,7 @@ Public Class IniTests
 
     <Fact>
     Public Sub GetIniInfoCountsTheKeysOfASection()
+        Assert.Equal(0, GetIniInfo("A"))
         SetIniS("A", "One", "1")
         SetIniS("A", "Two", "2")
         SetIniS("A", "Three", "3")

@@ -340,6 +340,8 @@ Module Wordfunc
         Dim content As String
         Dim ikc As Integer
         Dim ia As StreamReader
+        ' A file not yet written holds no section, so the count is 0.
+        If Not File.Exists(AppProFileName(iniFileName)) Then Return 0
         ia = New StreamReader(AppProFileName(iniFileName))
         content = ""
         Try

@@ -38,6 +38,7 @@ Public Class WordfuncTests
         Assert.Equal(bytes, IO.File.ReadAllBytes(file))
         Assert.StartsWith("读嵌入的资源文件失败! ", LoadResData("missing.wav"))
         play("notify.wav")
+        play("missing.wav")
     End Sub
 
     <Fact>

@@ -114,7 +114,8 @@ Module Wordfunc
     '--------------
     Public Sub play(ByVal file As String)
         Dim nbyte As Byte() = Nothing
-        LoadResData(file, nbyte, "")
+        ' A resource that cannot be read plays nothing.
+        If LoadResData(file, nbyte, "") <> "True" Then Exit Sub
         ' Any sound still playing is stopped first. WaitToComplete blocks the caller until
         ' playback ends.
         My.Computer.Audio.Stop()

@@ -18,6 +18,19 @@ Public Class ShadowFormTests
     End Sub
 
     <Fact>
+    Public Sub ShadowOfAChildControlSitsAroundItOnTheScreen()
+        Using f As Form = Shown(New Form() With {.StartPosition = FormStartPosition.Manual, .Location = New Point(100, 100)})
+            Dim c As New Panel() With {.Location = New Point(20, 30), .Size = New Size(50, 40), .Parent = f}
+            Dim s As New ShadowForm(c)
+            s.Show()
+            s.ShadowWidth = 10
+            Assert.Equal(New Rectangle(f.PointToScreen(New Point(10, 20)), New Size(70, 60)), s.Bounds)
+            c.Left = 40
+            Assert.Equal(f.PointToScreen(New Point(30, 20)), s.Location)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuShadowShowsWhenItOpens()
         Using f As Form = Shown(New Form()), m As New ContextMenuStrip()
             m.Items.Add("项")

@@ -172,8 +172,10 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
 #Region "方法"
 
     Private Sub LocationChange() Handles ZControl.LocationChanged '控件显示位置变化时
-        ' Only position is tracked here. Size changes go through ReSet.
-        Location = New Point(ZControl.Location.X - _ShadowWidth, ZControl.Location.Y - _ShadowWidth)
+        ' Only position is tracked here. Size changes go through ReSet. A child control's location is
+        ' in its parent's client area, so it is taken to the screen.
+        Dim p As Point = If(ZControl.Parent Is Nothing, ZControl.Location, ZControl.Parent.PointToScreen(ZControl.Location))
+        Location = New Point(p.X - _ShadowWidth, p.Y - _ShadowWidth)
     End Sub
 
     Private Sub SizeChange() Handles ZControl.SizeChanged '控件大小改变时
@@ -192,7 +194,8 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
         ' The window extends ShadowWidth on every side, so a 200x100 target with width 10 gives
         ' 220x120.
         Me.Size = New Size(ZControl.Size.Width + 2 * _ShadowWidth, ZControl.Size.Height + 2 * _ShadowWidth)
-        Me.Location = New Point(ZControl.Location.X - _ShadowWidth, ZControl.Location.Y - _ShadowWidth)
+        Dim p As Point = If(ZControl.Parent Is Nothing, ZControl.Location, ZControl.Parent.PointToScreen(ZControl.Location))
+        Me.Location = New Point(p.X - _ShadowWidth, p.Y - _ShadowWidth)
     End Sub
 
     Private Function SetShadowImage() As Bitmap

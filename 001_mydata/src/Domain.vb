@@ -174,6 +174,7 @@ Public Class MyText
                 New Rectangle(0, 0, Me.Width, Me.Height), _
                 BorderColor, _
                 ButtonBorderStyle.Solid)
+            g.Dispose()
             ReleaseDC(m.HWnd, h)
         End If
 

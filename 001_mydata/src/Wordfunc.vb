@@ -203,10 +203,9 @@ Module Wordfunc
         Else
             hRgn = CreateRoundRectRgn(0, 0, si.Width, si.Height, 15, 25)
         End If
-        SetWindowRgn(hwnd, hRgn, True)
-        ' The region handle is released right after SetWindowRgn, so no region stays referenced by
-        ' this method.
-        DeleteObject(hRgn)
+        ' Once SetWindowRgn succeeds the system owns the region, so the handle is deleted only when
+        ' it fails.
+        If SetWindowRgn(hwnd, hRgn, True) = 0 Then DeleteObject(hRgn)
     End Sub
 
 

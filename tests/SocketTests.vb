@@ -69,4 +69,20 @@ Public Class SocketTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ADatagramForAFormThatIsGoneEndsTheReceivingWithoutAnError()
+        Dim f As Form = Shown(New Form())
+        Dim skt As New clsSKT(f)
+        Dim thread As Threading.Thread = GetType(clsSKT).GetField("receivingThread", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(skt)
+        f.Dispose()
+        Using u As New UdpClient()
+            u.Send({65, 0}, 2, "127.0.0.1", 13310)
+            Assert.True(thread.Join(2000))
+            u.Send({65, 0}, 2, "127.0.0.1", 13310)
+        End Using
+        ' The thread's own loop, run here, where an error that escapes it shows.
+        GetType(clsSKT).GetMethod("ReceiveMessages", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(skt, Nothing)
+        skt.Dispose()
+    End Sub
 End Class

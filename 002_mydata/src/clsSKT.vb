@@ -43,18 +43,22 @@ Public Class clsSKT
         Dim relst(1) As String
         Dim receiveBytes, port As String
 
-        Do While True
-            ' 接收传入消息
-            receiveBytes = System.Text.Encoding.Unicode.GetString(ReceivSoket.Receive(receivePoint))
-            port = receivePoint.Address.ToString
-            relst(0) = port
-            relst(1) = receiveBytes
-            ' Invoke waits until UpdateUI finishes on the UI thread, so the next loop pass can
-            ' reuse relst without overwriting values still being read.
-            main.Invoke(New Action(Of Object)(AddressOf UpdateUI), CObj(relst))
+        Try
+            Do While True
+                ' 接收传入消息
+                receiveBytes = System.Text.Encoding.Unicode.GetString(ReceivSoket.Receive(receivePoint))
+                port = receivePoint.Address.ToString
+                relst(0) = port
+                relst(1) = receiveBytes
+                ' Invoke waits until UpdateUI finishes on the UI thread, so the next loop pass can
+                ' reuse relst without overwriting values still being read.
+                main.Invoke(New Action(Of Object)(AddressOf UpdateUI), CObj(relst))
 
-            System.Threading.Thread.Sleep(1)
-        Loop
+                System.Threading.Thread.Sleep(1)
+            Loop
+        Catch ex As Exception
+            ' A closed socket or a form that is gone ends the receiving thread, not the program.
+        End Try
     End Sub
 
     Private Sub UpdateUI(ByVal a As Object)

@@ -26,9 +26,11 @@ Public Class clsSKT
         ' 将任何 IP 地址作为 IPAddress.Any 发送或在地址要求时发送
         receivePoint = New IPEndPoint(IPAddress.Any, 13310)  '指定数据从所有IP来，指定端口为发送端指定的port-->发送端套接字指定 
         Try
-            ' If the local port cannot be bound, End terminates the whole application.
+            ' If the local port cannot be bound, the cause is shown and End terminates the whole application.
             ReceivSoket = New UdpClient(receivePoint) '创建绑定到某本地端口的实例，使用receivePoint接收数据
         Catch ex As Exception
+            ' The box has no owner: the form that is still loading ends with it.
+            MessageBox.Show(CType(Nothing, IWin32Window), ex.Message)
             End
         End Try
         ' 创建监听线程（采用异步，会阻塞线程）

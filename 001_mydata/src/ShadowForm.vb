@@ -200,14 +200,15 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
 
     Private Function SetShadowImage() As Bitmap
         '设置阴影图像
-        If IsNothing(_ShadowImage) = True Then
-            ' The bitmap is created once at primary screen size and reused on every redraw.
-            _ShadowImage = New Bitmap(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
+        If IsNothing(_ShadowImage) = True OrElse _ShadowImage.Width < Width OrElse _ShadowImage.Height < Height Then
+            ' The bitmap is created at primary screen size, or larger when this window is, and reused on every redraw.
+            _ShadowImage = New Bitmap(Math.Max(Width, Screen.PrimaryScreen.Bounds.Width), Math.Max(Height, Screen.PrimaryScreen.Bounds.Height))
         End If
         Dim g As Graphics = Graphics.FromImage(_ShadowImage)
         ' Clearing is needed because the rings are drawn over whatever the reused bitmap already
         ' holds.
         g.Clear(Color.Transparent)
+        g.Dispose()
         If isRoundShadow Then
             _ShadowImage = SetRoundShadowStyle()
         Else
@@ -236,8 +237,11 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
             p.Color = Color.FromArgb(_Alpha_d, 0, 0, 0)
             ' Each ring is inset by i pixels, so the outer edge is faintest and it darkens toward
             ' the target.
-            g.DrawPath(p, CreateRoundPath(New Rectangle(i, i, Me.Width - 2 * i - 1, Me.Height - 2 * i - 1), ShadowWidth * 0.6))
+            Using path As GraphicsPath = CreateRoundPath(New Rectangle(i, i, Me.Width - 2 * i - 1, Me.Height - 2 * i - 1), ShadowWidth * 0.6)
+                g.DrawPath(p, path)
+            End Using
         Next
+        g.Dispose()
         p.Dispose()
         p = Nothing
         Return _ShadowImage
@@ -252,6 +256,7 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
             p.Color = Color.FromArgb(25.5 / _ShadowWidth * (i), 0, 0, 0) '保持_Alpha随i逐渐增大而增大。用于背景色和前景色融合
             g.DrawRectangle(p, New Rectangle(i, i, Me.Width - 2 * i - 1, Me.Height - 2 * i - 1)) '外层蒙版渐进实现阴影
         Next
+        g.Dispose()
         p.Dispose()
         p = Nothing
         Return _ShadowImage
@@ -289,7 +294,7 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
             blendFunc.BlendFlags = 0
             Dim inte As Integer
             Try
-                If Not UpdateLayeredWindow(Me.Handle, screenDC, topLoc, bitMapSize, memDc, srcLoc, 0, blendFunc, ULW_ALPHA) Then
+                If UpdateLayeredWindow(Me.Handle, screenDC, topLoc, bitMapSize, memDc, srcLoc, 0, blendFunc, ULW_ALPHA) = 0 Then
                     inte = GetLastError()
                 End If
             Catch ex As Exception

@@ -20,15 +20,19 @@ Public Class Radio
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.Default
         ' For Height 24, the outline is 14 by 14 at (5, 5) and the checked fill is 8 by 8 at (8,
         ' 8).
+        Dim box As New Pen(Color.Gray, 2)
         e.Graphics.DrawRectangle( _
-            New Pen(Color.Gray, 2), _
+            box, _
             New Rectangle(5, 5, Height - 10, Height - 10) _
         )
+        box.Dispose()
         If Checked Then
+            Dim fill As New SolidBrush(MainColor)
             e.Graphics.FillRectangle( _
-                New SolidBrush(MainColor), _
+                fill, _
                 New Rectangle(8, 8, Height - 16, Height - 16) _
             )
+            fill.Dispose()
         End If
         Dim f As New StringFormat
         f.Alignment = StringAlignment.Center
@@ -92,8 +96,9 @@ Public Class ChoosBok
         If m.Msg = 15 Or m.Msg = 307 Then
             Dim h As IntPtr = GetWindowDC(m.HWnd)
             Dim g As Graphics = Graphics.FromHdc(h)
+            Dim back As New SolidBrush(Me.BackColor), fore As New SolidBrush(ForeColor)
             g.FillRectangle( _
-                New SolidBrush(Me.BackColor), _
+                back, _
                 New Rectangle(0, 0, Width, Height) _
             )
             ControlPaint.DrawBorder( _
@@ -118,7 +123,7 @@ Public Class ChoosBok
                 g.DrawString( _
                     Text, _
                     Font, _
-                    New SolidBrush(ForeColor), _
+                    fore, _
                     New Rectangle(1, 1, Width, Height), _
                     f _
                 )
@@ -126,13 +131,14 @@ Public Class ChoosBok
                 g.DrawString( _
                     Text, _
                     Font, _
-                    New SolidBrush(ForeColor), _
+                    fore, _
                     New Rectangle(1, 1, t.Width, Height), _
                     f _
                 )
 
             End If
             f.Dispose()
+            back.Dispose() : fore.Dispose()
             g.Dispose()
             ReleaseDC(m.HWnd, h)
         End If

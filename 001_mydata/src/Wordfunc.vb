@@ -41,9 +41,9 @@ Module Wordfunc
     Public FN_14B = New Font(NameFont, t + 8, FontStyle.Bold, Gt, 134)
     Public FN_16B = New Font(NameFont, t + 10, FontStyle.Bold, Gt, 134)
     ''' <summary>
-    ''' FN_18B and FN_30B are both 38 px.
+    ''' As with the others, FN_n is t + n - 6 px: FN_18B is 26 px and FN_30B 38 px.
     ''' </summary>
-    Public FN_18B = New Font(NameFont, t + 24, FontStyle.Bold, Gt, 134)
+    Public FN_18B = New Font(NameFont, t + 12, FontStyle.Bold, Gt, 134)
     Public FN_30B = New Font(NameFont, t + 24, FontStyle.Bold, Gt, 134)
 
     Public FN_7L = New Font(NameFont, t + 1, FontStyle.Underline, Gt, 134)

@@ -194,8 +194,7 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
         ' The window extends ShadowWidth on every side, so a 200x100 target with width 10 gives
         ' 220x120.
         Me.Size = New Size(ZControl.Size.Width + 2 * _ShadowWidth, ZControl.Size.Height + 2 * _ShadowWidth)
-        Dim p As Point = If(ZControl.Parent Is Nothing, ZControl.Location, ZControl.Parent.PointToScreen(ZControl.Location))
-        Me.Location = New Point(p.X - _ShadowWidth, p.Y - _ShadowWidth)
+        Call LocationChange()
     End Sub
 
     Private Function SetShadowImage() As Bitmap

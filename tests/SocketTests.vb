@@ -19,6 +19,10 @@ Public Class SocketTests
         End Try
     End Function
 
+    Shared Function ReceivingThread(skt As clsSKT) As Threading.Thread
+        Return GetType(clsSKT).GetField("receivingThread", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(skt)
+    End Function
+
     <Fact>
     Public Sub DatagramRaisesRecevMsgOnTheFormsThread()
         Using f As Form = Shown(New Form())
@@ -62,7 +66,7 @@ Public Class SocketTests
     Public Sub DisposeEndsTheThreadAndFreesPort13310()
         Using f As New Form()
             Dim skt As New clsSKT(f)
-            Dim thread As Threading.Thread = GetType(clsSKT).GetField("receivingThread", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(skt)
+            Dim thread As Threading.Thread = ReceivingThread(skt)
             skt.Dispose()
             Assert.True(thread.Join(2000))
             Using again As New UdpClient(13310)
@@ -74,7 +78,7 @@ Public Class SocketTests
     Public Sub ADatagramForAFormThatIsGoneEndsTheReceivingWithoutAnError()
         Dim f As Form = Shown(New Form())
         Dim skt As New clsSKT(f)
-        Dim thread As Threading.Thread = GetType(clsSKT).GetField("receivingThread", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(skt)
+        Dim thread As Threading.Thread = ReceivingThread(skt)
         f.Dispose()
         Using u As New UdpClient()
             u.Send({65, 0}, 2, "127.0.0.1", 13310)

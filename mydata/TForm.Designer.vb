@@ -29,11 +29,11 @@ Partial Class TForm
         Me.mMove = New System.Windows.Forms.ToolStripMenuItem()
         Me.mMin = New System.Windows.Forms.ToolStripMenuItem()
         Me.mMax = New System.Windows.Forms.ToolStripMenuItem()
-        Me.TPMRETURNCMDToolStripMenuItem = New System.Windows.Forms.ToolStripSeparator()
+        Me.mSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.mClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolT = New System.Windows.Forms.ToolTip(Me.components)
         Me.ICM0 = New System.Windows.Forms.Label()
-        Me.tpan111 = New System.Windows.Forms.Panel()
+        Me.ICMPanel = New System.Windows.Forms.Panel()
         Me.ICMs3 = New System.Windows.Forms.Label()
         Me.ICMs2 = New System.Windows.Forms.Label()
         Me.ICMs1 = New System.Windows.Forms.Label()
@@ -49,14 +49,14 @@ Partial Class TForm
         Me.UBMax = New mydata.OButton()
         Me.UBClose = New mydata.OButton()
         Me.SysMenu.SuspendLayout()
-        Me.tpan111.SuspendLayout()
+        Me.ICMPanel.SuspendLayout()
         Me.Ctrbox.SuspendLayout()
         Me.SuspendLayout()
         '
         'SysMenu
         '
-        Me.SysMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mNormal, Me.mMove, Me.mMin, Me.mMax, Me.TPMRETURNCMDToolStripMenuItem, Me.mClose})
-        Me.SysMenu.Name = "ContextMenuStrip1"
+        Me.SysMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mNormal, Me.mMove, Me.mMin, Me.mMax, Me.mSeparator, Me.mClose})
+        Me.SysMenu.Name = "SysMenu"
         Me.SysMenu.Size = New System.Drawing.Size(162, 150)
         '
         'mNormal
@@ -83,10 +83,10 @@ Partial Class TForm
         Me.mMax.Size = New System.Drawing.Size(161, 28)
         Me.mMax.Text = "最大化(&X)"
         '
-        'TPMRETURNCMDToolStripMenuItem
+        'mSeparator
         '
-        Me.TPMRETURNCMDToolStripMenuItem.Name = "TPMRETURNCMDToolStripMenuItem"
-        Me.TPMRETURNCMDToolStripMenuItem.Size = New System.Drawing.Size(158, 6)
+        Me.mSeparator.Name = "mSeparator"
+        Me.mSeparator.Size = New System.Drawing.Size(158, 6)
         '
         'mClose
         '
@@ -107,22 +107,22 @@ Partial Class TForm
         Me.ICM0.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.ICM0.Visible = False
         '
-        'tpan111
+        'ICMPanel
         '
-        Me.tpan111.BackColor = System.Drawing.Color.Black
-        Me.tpan111.Controls.Add(Me.ICMs3)
-        Me.tpan111.Controls.Add(Me.ICMs2)
-        Me.tpan111.Controls.Add(Me.ICMs1)
-        Me.tpan111.Controls.Add(Me.ICM3)
-        Me.tpan111.Controls.Add(Me.ICMs0)
-        Me.tpan111.Controls.Add(Me.ICM2)
-        Me.tpan111.Controls.Add(Me.ICM1)
-        Me.tpan111.Controls.Add(Me.ICM0)
-        Me.tpan111.Location = New System.Drawing.Point(179, -324)
-        Me.tpan111.Name = "tpan111"
-        Me.tpan111.Size = New System.Drawing.Size(397, 124)
-        Me.tpan111.TabIndex = 19
-        Me.tpan111.Visible = False
+        Me.ICMPanel.BackColor = System.Drawing.Color.Black
+        Me.ICMPanel.Controls.Add(Me.ICMs3)
+        Me.ICMPanel.Controls.Add(Me.ICMs2)
+        Me.ICMPanel.Controls.Add(Me.ICMs1)
+        Me.ICMPanel.Controls.Add(Me.ICM3)
+        Me.ICMPanel.Controls.Add(Me.ICMs0)
+        Me.ICMPanel.Controls.Add(Me.ICM2)
+        Me.ICMPanel.Controls.Add(Me.ICM1)
+        Me.ICMPanel.Controls.Add(Me.ICM0)
+        Me.ICMPanel.Location = New System.Drawing.Point(179, -324)
+        Me.ICMPanel.Name = "ICMPanel"
+        Me.ICMPanel.Size = New System.Drawing.Size(397, 124)
+        Me.ICMPanel.TabIndex = 19
+        Me.ICMPanel.Visible = False
         '
         'ICMs3
         '
@@ -409,7 +409,7 @@ Partial Class TForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(592, 484)
-        Me.Controls.Add(Me.tpan111)
+        Me.Controls.Add(Me.ICMPanel)
         Me.Controls.Add(Me.Ctrbox)
         Me.DoubleBuffered = True
         Me.Font = Wordfunc.FN_9
@@ -424,7 +424,7 @@ Partial Class TForm
         Me.Tag = ""
         Me.Text = "易控"
         Me.SysMenu.ResumeLayout(False)
-        Me.tpan111.ResumeLayout(False)
+        Me.ICMPanel.ResumeLayout(False)
         Me.Ctrbox.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
@@ -434,12 +434,12 @@ Partial Class TForm
     Friend WithEvents mNormal As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mMin As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mMax As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents TPMRETURNCMDToolStripMenuItem As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mMove As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolT As System.Windows.Forms.ToolTip
     Friend WithEvents ICM0 As System.Windows.Forms.Label
-    Friend WithEvents tpan111 As System.Windows.Forms.Panel
+    Friend WithEvents ICMPanel As System.Windows.Forms.Panel
     Friend WithEvents ICM3 As System.Windows.Forms.Label
     Friend WithEvents ICMs0 As System.Windows.Forms.Label
     Friend WithEvents ICM2 As System.Windows.Forms.Label

@@ -527,22 +527,22 @@ Public Class OButton
         ' to persist.
         colorNormal = BackColor
     End Sub
-    Private Sub UserButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub OButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' Focus is taken on press so the control behaves like a button in the focus order. Down
         ' stays set until MouseUp.
         Focus()
         Down = True
         Refresh()
     End Sub
-    Private Sub UserButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
+    Private Sub OButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
         hover = True
         Refresh()
     End Sub
-    Private Sub UserButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+    Private Sub OButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         hover = False
         Refresh()
     End Sub
-    Private Sub UserButton_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub OButton_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         Down = False
         Refresh()
     End Sub

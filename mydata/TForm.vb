@@ -94,7 +94,7 @@ Public Class TForm
         Refresh()
     End Sub
 
-    Private Sub MyPanel_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
+    Private Sub TForm_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         Focus()
         If Cursor = Cursors.Default And e.Y < Padding.Top Then
             ' Hit test for the caption icon: x from 6 to 31, y in a 24 px band centred in the
@@ -128,7 +128,7 @@ Public Class TForm
             End If
         End If
     End Sub
-    Private Sub Form1_MouseMove(sender As Object, e As MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub TForm_MouseMove(sender As Object, e As MouseEventArgs) Handles MyBase.MouseMove
         ' Edge resizing works only in the Normal state, and only while MaximizeBox is True.
         If WindowState <> FormWindowState.Normal Or MaximizeBox = False Then Exit Sub
         ' -2 in Mpoint.X means no press is active; it starts so and MouseUp sets it. Until then a move only picks
@@ -198,13 +198,13 @@ Public Class TForm
         End If
 
     End Sub
-    Private Sub Form1_MouseUp(sender As Object, e As MouseEventArgs) Handles MyBase.MouseUp
+    Private Sub TForm_MouseUp(sender As Object, e As MouseEventArgs) Handles MyBase.MouseUp
         Mpoint.X = -2
         If Cursor <> Cursors.Default Then
             Cursor = Cursors.Default
         End If
     End Sub
-    Private Sub Form1_MouseLeave(sender As Object, e As EventArgs) Handles MyBase.MouseLeave
+    Private Sub TForm_MouseLeave(sender As Object, e As EventArgs) Handles MyBase.MouseLeave
         Cursor = Cursors.Default
     End Sub
     ''' <summary>
@@ -345,7 +345,7 @@ Public Class TForm
     ''' Single-shot timer. With its 50 ms interval, several moves collapse into one SetBounds using
     ''' the latest Rc.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles TformTime.Tick
+    Private Sub TformTime_Tick(sender As Object, e As EventArgs) Handles TformTime.Tick
         TformTime.Enabled = False
         Me.SetBounds(Rc.X, Rc.Y, Rc.Width, Rc.Height)
     End Sub

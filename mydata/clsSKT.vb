@@ -10,7 +10,7 @@ Public Class clsSKT
     Public Event RecevMsg As RecevMsgEventHandler
     ' 属性声明
     Public Sport As Integer = 13300 'Sport 是客户软件接收端口. 与任务服务器的Rport相同.
-    Dim ReceivSoket As UdpClient
+    Dim ReceiveSocket As UdpClient
     Dim SendSocket As UdpClient
     Dim receivePoint As IPEndPoint
     Dim sendPoint As IPEndPoint
@@ -27,7 +27,7 @@ Public Class clsSKT
         receivePoint = New IPEndPoint(IPAddress.Any, 13310)  '指定数据从所有IP来，指定端口为发送端指定的port-->发送端套接字指定 
         Try
             ' If the local port cannot be bound, the cause is shown and End terminates the whole application.
-            ReceivSoket = New UdpClient(receivePoint) '创建绑定到某本地端口的实例，使用receivePoint接收数据
+            ReceiveSocket = New UdpClient(receivePoint) '创建绑定到某本地端口的实例，使用receivePoint接收数据
         Catch ex As Exception
             ' The box has no owner: the form that is still loading ends with it.
             MessageBox.Show(CType(Nothing, IWin32Window), ex.Message)
@@ -43,15 +43,15 @@ Public Class clsSKT
         '   将使用线程，接收到数小据后，通过主程与线程隔离之消息传递，完成界面刷新等操作
         '   在CLS中声明事件，由窗体自已实现，实现将线程事件发回窗体
         Dim relst(1) As String
-        Dim receiveBytes, port As String
+        Dim info, ip As String
 
         Try
             Do While True
                 ' 接收传入消息
-                receiveBytes = System.Text.Encoding.Unicode.GetString(ReceivSoket.Receive(receivePoint))
-                port = receivePoint.Address.ToString
-                relst(0) = port
-                relst(1) = receiveBytes
+                info = System.Text.Encoding.Unicode.GetString(ReceiveSocket.Receive(receivePoint))
+                ip = receivePoint.Address.ToString
+                relst(0) = ip
+                relst(1) = info
                 ' Invoke waits until UpdateUI finishes on the UI thread, so the next loop pass can
                 ' reuse relst without overwriting values still being read.
                 main.Invoke(New Action(Of Object)(AddressOf UpdateUI), CObj(relst))
@@ -91,7 +91,7 @@ Public Class clsSKT
 
     Public Sub Dispose()
         receivingThread.Abort()
-        ReceivSoket.Close()
+        ReceiveSocket.Close()
         SendSocket.Close()
     End Sub
 

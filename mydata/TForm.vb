@@ -100,10 +100,7 @@ Public Class TForm
             ' Hit test for the caption icon: x from 6 to 31, y in a 24 px band centred in the
             ' caption. With Padding.Top 56 that is 16 < y < 40.
             If e.X < 32 And e.X > 5 And e.Y > (Padding.Top - 24) / 2 And e.Y < Padding.Top - (Padding.Top - 24) / 2 Then
-                Dim cursorArea As New Rectangle(0, 0, 100, 100)
-                Dim mp As Point = e.Location
-                mp = PointToScreen(mp)
-                SysMenu.Show(mp)
+                SysMenu.Show(PointToScreen(e.Location))
             Else
                 ' Static keeps the last caption press time, so a second press within 300 ms counts
                 ' as a double-click.

@@ -258,24 +258,24 @@ Public Class TForm
     End Sub
 
     ''' <summary>
-    ''' Cuts frame n (1-based) out of a strip of five equal frames. The column act of row xu is used
+    ''' Cuts frame n (1-based) out of a strip of five equal frames. The column act of the row is used
     ''' when it has an image, else column 0. ByRef, so the caller's old image is disposed and
     ''' replaced. Example: a 150 px strip gives wid 30, and n = 3 copies x 60 to 89.
     ''' </summary>
-    Private Sub GetImg(ByRef Ima As Image, ByVal n As Integer, ByVal act As Integer, xu As Integer)
+    Private Sub GetImg(ByRef Ima As Image, ByVal n As Integer, ByVal act As Integer, row As Integer)
 
-        Dim im As Image = ICM(xu, 0).Image
-        If ICM(xu, act).Image IsNot Nothing Then im = ICM(xu, act).Image
+        Dim im As Image = ICM(row, 0).Image
+        If ICM(row, act).Image IsNot Nothing Then im = ICM(row, act).Image
 
 
         Dim wid As Integer = im.Width \ 5
-        Dim Ima2 As New Bitmap(wid, im.Height)
-        Dim g As Graphics = Graphics.FromImage(Ima2)
+        Dim frame As New Bitmap(wid, im.Height)
+        Dim g As Graphics = Graphics.FromImage(frame)
         g.DrawImage(im, New Rectangle(0, 0, wid, im.Height), _
                     New Rectangle((n - 1) * wid, 0, wid, im.Height), GraphicsUnit.Pixel)
         g.Dispose()
         If Ima IsNot Nothing Then Ima.Dispose()
-        Ima = Ima2
+        Ima = frame
     End Sub
 
 

@@ -288,7 +288,7 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
 
             blendFunc.BlendOp = AC_SRC_OVER '只允许AC_SRC_OVER
             ' A constant alpha of 255 leaves the per-pixel alpha of the bitmap unchanged.
-            blendFunc.SourceConstantAlpha = Byte.Parse("255")
+            blendFunc.SourceConstantAlpha = 255
             blendFunc.AlphaFormat = AC_SRC_ALPHA
             blendFunc.BlendFlags = 0
             Dim inte As Integer

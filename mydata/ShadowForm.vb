@@ -28,16 +28,16 @@ ByRef sloc As WinPoint, ByVal c As Integer, ByRef bd As BLENDFUNCTION, ByVal x A
     End Function
 
     <DllImport("gdi32.dll")> _
-    Private Shared Function CreateCompatibleDC(ByVal intptr As IntPtr) As IntPtr
+    Private Shared Function CreateCompatibleDC(ByVal hdc As IntPtr) As IntPtr
     End Function
     <DllImport("user32.dll")> _
     Private Shared Function GetDC(ByVal hwnd As IntPtr) As IntPtr
     End Function
     <DllImport("gdi32.dll")> _
-    Private Shared Function DeleteObject(ByVal hwnd As IntPtr) As Boolean
+    Private Shared Function DeleteObject(ByVal hObject As IntPtr) As Boolean
     End Function
     <DllImport("gdi32.dll")> _
-    Private Shared Function SelectObject(ByVal hwnd As IntPtr, ByVal obj As IntPtr) As Integer
+    Private Shared Function SelectObject(ByVal hdc As IntPtr, ByVal obj As IntPtr) As Integer
     End Function
 
     Private Const AC_SRC_OVER As Byte = 0

@@ -58,18 +58,18 @@ Public Class ChoosBok
     ''' and index 1 as the inner text box.
     ''' </summary>
     Sub New()
-        b = Controls(0)
-        t = Controls(1)
+        Buttons = Controls(0)
+        Edit = Controls(1)
         ' The inner text box stays hidden, so the only visible text is what WndProc paints.
-        t.Hide()
-        t.Left = 20
+        Edit.Hide()
+        Edit.Left = 20
     End Sub
     ''' <summary>
     ''' The border defaults to the system window-frame colour until BorderColor is set.
     ''' </summary>
     Dim m_bColor As Color = SystemColors.WindowFrame
-    Dim WithEvents t As TextBox
-    Dim WithEvents b As Control
+    Dim WithEvents Edit As TextBox
+    Dim WithEvents Buttons As Control
     Property BorderColor() As Color
         Get
             Return m_bColor
@@ -119,7 +119,7 @@ Public Class ChoosBok
             f.LineAlignment = StringAlignment.Center
             ' With the spin buttons hidden, the text gets the full width. Otherwise it is clipped
             ' to the inner box's width so it does not run under the buttons.
-            If b.Visible = False Then
+            If Buttons.Visible = False Then
                 g.DrawString( _
                     Text, _
                     Font, _
@@ -132,7 +132,7 @@ Public Class ChoosBok
                     Text, _
                     Font, _
                     fore, _
-                    New Rectangle(1, 1, t.Width, Height), _
+                    New Rectangle(1, 1, Edit.Width, Height), _
                     f _
                 )
 

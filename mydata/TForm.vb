@@ -234,22 +234,22 @@ Public Class TForm
         Me.TopMost = UbLock.Checked
     End Sub
     
-    Private Sub 关闭ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mClose.Click
+    Private Sub mClose_Click(sender As Object, e As EventArgs) Handles mClose.Click
         Call UBClose_Click(sender, e)
     End Sub
-    Private Sub 最大化ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mMax.Click
+    Private Sub mMax_Click(sender As Object, e As EventArgs) Handles mMax.Click
         Call UBMax_Click(sender, e)
     End Sub
-    Private Sub 最小化ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mMin.Click
+    Private Sub mMin_Click(sender As Object, e As EventArgs) Handles mMin.Click
         Call UBMin_Click(sender, e)
     End Sub
     ''' <summary>
     ''' UBMax_Click toggles, so from Maximized this restores.
     ''' </summary>
-    Private Sub 还原ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mNormal.Click
+    Private Sub mNormal_Click(sender As Object, e As EventArgs) Handles mNormal.Click
         Call UBMax_Click(sender, e)
     End Sub
-    Private Sub 移动MToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mMove.Click
+    Private Sub mMove_Click(sender As Object, e As EventArgs) Handles mMove.Click
         ' Middle of the caption: with width 592 and Padding.Top 56, that is (296, 28).
         Dim p As Point = New Point(CInt(Me.Width / 2), CInt(Me.Padding.Top / 2))
         p = PointToScreen(p)

@@ -629,10 +629,10 @@ Public Class OButton
                     ' Each ring is inset one more pixel, and the -1 keeps the one-pixel pen inside
                     ' the client area.
                     Dim r As New Rectangle(i, i, Width - 2 * i - 1, Height - 2 * i - 1)
-                    Dim br As Drawing2D.GraphicsPath = CreateRoundPath(r, 4)
-                    .DrawPath(p, br)
-                    br.Dispose()
-                    br = Nothing
+                    Dim path As Drawing2D.GraphicsPath = CreateRoundPath(r, 4)
+                    .DrawPath(p, path)
+                    path.Dispose()
+                    path = Nothing
                 Next
                 p.Dispose()
                 p = Nothing

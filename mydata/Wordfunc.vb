@@ -246,8 +246,7 @@ Module Wordfunc
 
     Public Function WriteINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String, ByVal FileName As String) As Integer
         ' lpDefault is the value written. The result is nonzero on success.
-        Dim n As Integer = WritePrivateProfileString(Section, AppName, lpDefault, FileName)
-        Return n
+        Return WritePrivateProfileString(Section, AppName, lpDefault, FileName)
     End Function
 
     Public Function GetIniS(ByVal SectionName As String, ByVal KeyWord As String, Optional ByVal DefString As String = "") As String
@@ -270,7 +269,7 @@ Module Wordfunc
                 BufString = BufString & Mid$(nBuf, i, 1)
             Next
         Else
-            FI = WritePrivateProfileString(SectionName, KeyWord, DefString, AppProFileName(iniFileName))
+            WritePrivateProfileString(SectionName, KeyWord, DefString, AppProFileName(iniFileName))
             BufString = DefString
         End If
         GetIniS = BufString
@@ -295,18 +294,16 @@ Module Wordfunc
     ' ##### 保存 SectionName Section 的 KeyWord 关键字的 ValStr 字符串
     ' #############################################################################
     Public Sub SetIniS(ByVal SectionName As String, ByVal KeyWord As String, ByVal ValStr As String)
-        Dim i As Integer
-        i = WritePrivateProfileString(SectionName, KeyWord, ValStr, AppProFileName(iniFileName))
+        WritePrivateProfileString(SectionName, KeyWord, ValStr, AppProFileName(iniFileName))
     End Sub
 
 
     Public Sub SetIniN(ByVal SectionName As String, ByVal KeyWord As String, ByVal ValInt As Integer)
-        Dim i As Integer
         ' Str puts a leading space before non-negative numbers: Str(5) is " 5".
         Dim OStr As String = Str(ValInt)
 
         Try
-            i = WritePrivateProfileString(SectionName, KeyWord, OStr, AppProFileName(iniFileName))
+            WritePrivateProfileString(SectionName, KeyWord, OStr, AppProFileName(iniFileName))
         Catch ex As Exception
         End Try
 
@@ -314,17 +311,15 @@ Module Wordfunc
     End Sub
 
     Public Sub DelIniKey(ByVal SectionName As String, ByVal KeyWord As String)
-        Dim i As Integer
         Dim OStr As String = Nothing
         ' A Nothing value removes only this key.
-        i = WritePrivateProfileString(SectionName, KeyWord, OStr, AppProFileName(iniFileName))
+        WritePrivateProfileString(SectionName, KeyWord, OStr, AppProFileName(iniFileName))
     End Sub
 
     Public Sub DelIniSec(ByVal SectionName As String)
-        Dim i As Integer
         Dim OStr As String = Nothing
         ' A Nothing key removes the whole section.
-        i = WritePrivateProfileString(SectionName, OStr, "", AppProFileName(iniFileName))
+        WritePrivateProfileString(SectionName, OStr, "", AppProFileName(iniFileName))
     End Sub
 
 

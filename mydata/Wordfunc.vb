@@ -262,7 +262,7 @@ Module Wordfunc
 
         If FI > 0 Then
             BufString = ""
-            For i = 1 To 144
+            For i = 1 To SZ
                 ' The buffer is space-filled, so the value ends at the first null. Values longer
                 ' than 143 characters come back truncated.
                 If Asc(Mid$(nBuf, i, 1)) = 0 Then Exit For

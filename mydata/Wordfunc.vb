@@ -346,7 +346,6 @@ Module Wordfunc
         ia.Close()
         ia.Dispose()
 
-        Dim isConf As Boolean = False
         Dim KeyCount As Short = 0
 
         ' vbCrLf is passed where a Char is expected, so only its first character, CR, is used.
